@@ -57,6 +57,8 @@ Partial Class AutoFilTable
         Me.Label7 = New System.Windows.Forms.Label()
         Me.Label5 = New System.Windows.Forms.Label()
         Me.FlatArea0 = New AutoFillTool.FlatArea()
+        Me.FlatArea1 = New AutoFillTool.FlatArea()
+        Me.FlatArea2 = New AutoFillTool.FlatArea()
         Me.FlatArea3 = New AutoFillTool.FlatArea()
         CType(Me.FrmA, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.FrmA.Panel1.SuspendLayout()
@@ -106,6 +108,8 @@ Partial Class AutoFilTable
         Me.FlowLayoutPanel1.BackColor = System.Drawing.Color.White
         Me.FlowLayoutPanel1.Controls.Add(Me.PictureBox1)
         Me.FlowLayoutPanel1.Controls.Add(Me.FlatArea0)
+        Me.FlowLayoutPanel1.Controls.Add(Me.FlatArea1)
+        Me.FlowLayoutPanel1.Controls.Add(Me.FlatArea2)
         Me.FlowLayoutPanel1.Controls.Add(Me.FlatArea3)
         Me.FlowLayoutPanel1.Controls.Add(Me.Label10)
         Me.FlowLayoutPanel1.ForeColor = System.Drawing.SystemColors.InfoText
@@ -468,10 +472,37 @@ Partial Class AutoFilTable
         Me.FlatArea0.Location = New System.Drawing.Point(3, 122)
         Me.FlatArea0.Margin = New System.Windows.Forms.Padding(3, 0, 3, 1)
         Me.FlatArea0.Name = "FlatArea0"
-        Me.FlatArea0.Size = New System.Drawing.Size(148, 160)
+        Me.FlatArea0.Size = New System.Drawing.Size(148, 100)
         Me.FlatArea0.TabIndex = 1
         Me.FlatArea0.Text = "当前:选择区域" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "步骤1/3" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10)
         Me.FlatArea0.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'FlatArea1
+        '
+        Me.FlatArea1.BackColor = System.Drawing.Color.LightBlue
+        Me.FlatArea1.Dock = System.Windows.Forms.DockStyle.Top
+        Me.FlatArea1.Font = New System.Drawing.Font("宋体", 10.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.FlatArea1.Location = New System.Drawing.Point(3, 191)
+        Me.FlatArea1.Margin = New System.Windows.Forms.Padding(3, 0, 3, 1)
+        Me.FlatArea1.Name = "FlatArea1"
+        Me.FlatArea1.Size = New System.Drawing.Size(148, 68)
+        Me.FlatArea1.TabIndex = 2
+        Me.FlatArea1.Text = "二. 字段关联"
+        Me.FlatArea1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'FlatArea2
+        '
+        Me.FlatArea2.BackColor = System.Drawing.Color.LightBlue
+        Me.FlatArea2.Dock = System.Windows.Forms.DockStyle.Top
+        Me.FlatArea2.Font = New System.Drawing.Font("宋体", 10.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.FlatArea2.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.FlatArea2.Location = New System.Drawing.Point(3, 260)
+        Me.FlatArea2.Margin = New System.Windows.Forms.Padding(3, 0, 3, 1)
+        Me.FlatArea2.Name = "FlatArea2"
+        Me.FlatArea2.Size = New System.Drawing.Size(148, 68)
+        Me.FlatArea2.TabIndex = 3
+        Me.FlatArea2.Text = "三. 确认填表"
+        Me.FlatArea2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'FlatArea3
         '
@@ -531,6 +562,8 @@ Partial Class AutoFilTable
     Friend WithEvents FlowLayoutPanel1 As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
     Friend WithEvents FlatArea0 As FlatArea
+    Friend WithEvents FlatArea1 As FlatArea
+    Friend WithEvents FlatArea2 As FlatArea
     Friend WithEvents FlatArea3 As FlatArea
     Friend WithEvents FrmLeft As System.Windows.Forms.SplitContainer
     Friend WithEvents FrmMain As System.Windows.Forms.SplitContainer

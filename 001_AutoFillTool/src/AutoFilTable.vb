@@ -39,22 +39,33 @@ Public Class AutoFilTable
         Me.Panel_step1.Dock = DockStyle.Fill
         Me.Panel_step2.Dock = DockStyle.Fill
         Me.FlatArea0.Enabled = True
+        FlatArea1.Enabled = True
+        FlatArea2.Enabled = True
         Me.btns1_next.Enabled = False
         Me.btns2_next.Enabled = False
 
 
         Select Case newSp
             Case 0
+                FlatArea0.SetSelected(True)
+                FlatArea1.SetSelected(False)
+                FlatArea2.SetSelected(False)
                 Me.Panel_dstStyle.Visible = True
                 Me.Panel_srcStyle.Visible = True
                 Me.Panel_step0.BringToFront()
                 Me.FlatArea0.Text = "当前:选择区域" & vbCrLf & vbCrLf & "步骤1/3"
             Case 1
+                FlatArea0.SetSelected(False)
+                FlatArea1.SetSelected(True)
+                FlatArea2.SetSelected(False)
                 Me.lbl_leftInfo.Visible = True
                 Me.lbl_rightInfo.Visible = True
                 Me.Panel_step1.BringToFront()
                 Me.FlatArea0.Text = "当前:选择区域" & vbCrLf & vbCrLf & "步骤2/3"
             Case 2
+                FlatArea0.SetSelected(False)
+                FlatArea1.SetSelected(False)
+                FlatArea2.SetSelected(True)
                 Me.lbl_leftInfo.Visible = True
                 Me.lbl_rightInfo.Visible = True
                 Me.Panel_step2.BringToFront()
@@ -108,6 +119,48 @@ Public Class AutoFilTable
         ChangeStep(m_step)
 
         Me.btns2_next.Enabled = True
+    End Sub
+
+    Private Sub FlatArea0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlatArea0.Click
+        ' Going back from step 1 or 2 discards the field links, but only after the user confirms.
+        If m_step = 1 Or m_step = 2 Then
+            If MsgBox("是否放弃已关联的字段？", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                Exit Sub
+            End If
+            m_Af.SetFrmCtlEvents(True)
+            m_Af.ClearData_HLCtls()
+        End If
+
+        m_step = 0
+        ChangeStep(m_step)
+    End Sub
+
+    Private Sub FlatArea1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlatArea1.Click
+        ' Only the move from step 0 validates and rebuilds the link controls; coming back from
+        ' step 2 keeps the existing links.
+        If m_step = 0 Then
+            Dim msg As String = ""
+            If Not m_Af.CheckStep0(msg) Then
+                MsgBox(msg)
+                Exit Sub
+            End If
+            m_Af.SetFrmCtlEvents(False)
+            m_Af.GenHLCtls()
+        End If
+
+        m_step = 1
+        ChangeStep(m_step)
+    End Sub
+
+    Private Sub FlatArea2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlatArea2.Click
+
+        If m_step = 0 Then
+            MsgBox("请先进入步骤二！")
+            Exit Sub
+        End If
+        m_step = 2
+        ChangeStep(m_step)
+
     End Sub
 
     Private Sub FlatArea3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlatArea3.Click

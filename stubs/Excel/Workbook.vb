@@ -1,0 +1,84 @@
+' Stand-in for Excel's Workbook, Sheets and the macro project (see Application.vb).
+Public Class Workbook
+    Public ReadOnly Property Application As Application
+    Public ReadOnly Property Worksheets As New Sheets
+    Public Property ActiveSheet As Worksheet
+    Public ReadOnly Property VBProject As New VBProject
+    ''' <summary>The CSV file the first sheet is kept in; Nothing when the book lives in memory only.</summary>
+    Friend ReadOnly FilePath As String
+
+    Friend Sub New(ByVal app As Application, ByVal csvPath As String)
+        Application = app
+        FilePath = csvPath
+        Dim sheet As Worksheet
+        If String.IsNullOrEmpty(csvPath) Then
+            sheet = New Worksheet(Me, "Sheet1")
+        Else
+            sheet = New Worksheet(Me, IO.Path.GetFileNameWithoutExtension(csvPath))
+            If IO.File.Exists(csvPath) Then sheet.LoadCsv(csvPath)
+        End If
+        Worksheets.Add(sheet)
+        ActiveSheet = sheet
+    End Sub
+
+    Public ReadOnly Property Sheets As Sheets
+        Get
+            Return Worksheets
+        End Get
+    End Property
+
+    ''' <summary>Writes the first sheet back to the CSV file, if the book came from one.</summary>
+    Friend Sub SaveCsv(ByVal sheet As Worksheet)
+        If Not String.IsNullOrEmpty(FilePath) AndAlso Worksheets.IndexOf(sheet) = 0 Then sheet.WriteCsv(FilePath)
+    End Sub
+End Class
+
+Public Class Sheets
+    Inherits List(Of Worksheet)
+
+    ''' <summary>A sheet by its 1-based position or by its name.</summary>
+    Default Public Overloads ReadOnly Property Item(ByVal Index As Object) As Worksheet
+        Get
+            If TypeOf Index Is String Then Return Find(Index)
+            Return MyBase.Item(CInt(Index) - 1)
+        End Get
+    End Property
+
+    Public Overloads Function Find(ByVal name As String) As Worksheet
+        Return Me.FirstOrDefault(Function(s) String.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase))
+    End Function
+End Class
+
+Public Enum XlSheetVisibility
+    xlSheetVisible = -1
+    xlSheetHidden = 0
+    xlSheetVeryHidden = 2
+End Enum
+
+''' <summary>The workbook's macro project: its modules hold code, which the stand-in never runs.</summary>
+Public Class VBProject
+    Public ReadOnly Property VBComponents As New VBComponents
+End Class
+
+Public Class VBComponents
+    Inherits List(Of VBComponent)
+
+    Public Overloads Function Add(ByVal ComponentType As Integer) As VBComponent
+        Dim comp As New VBComponent
+        MyBase.Add(comp)
+        Return comp
+    End Function
+End Class
+
+Public Class VBComponent
+    Public Property Name As String
+    Public ReadOnly Property CodeModule As New CodeModule
+End Class
+
+Public Class CodeModule
+    Public ReadOnly Property Lines As New Text.StringBuilder
+
+    Public Sub AddFromFile(ByVal FileName As String)
+        Lines.Append(IO.File.ReadAllText(FileName))
+    End Sub
+End Class
