@@ -51,7 +51,6 @@ Public Class Form1
             ReloadLotXml("")
         End If
 
-        m_LotDoc.SetLotXmlPath("C:\Users\Administrator\Desktop\sample.lot")
 
         Me.RefreshMenuBtns()
     End Sub

@@ -348,7 +348,7 @@ ERR_HANDLE:
         Dim sp() As String
         sp = Regex.Split(grmItem.m_Strs.Trim, "[\[\]]")
 
-        For Each typeName In sp
+        For Each typeName As String In sp
             If (typeName.Trim.Length = 0) Then
                 Continue For
             End If
