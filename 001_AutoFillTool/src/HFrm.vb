@@ -6,7 +6,6 @@ Public Class HFrm
     Inherits FlowLayoutPanel
 
     Private m_bReact As Boolean = True
-    Private m_text As String = ""
 
     Public Sub New()
         Me.BackColor = Color.Pink
@@ -22,7 +21,7 @@ Public Class HFrm
     End Sub
 
     Public Sub ShowString(ByVal text As String)
-        m_text = text
+        Me.Text = text
         Me.Invalidate()
     End Sub
 
@@ -32,7 +31,7 @@ Public Class HFrm
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         MyBase.OnPaint(e)
-        TextRenderer.DrawText(e.Graphics, m_text, Me.Font, Me.ClientRectangle, Color.Black,
+        TextRenderer.DrawText(e.Graphics, Me.Text, Me.Font, Me.ClientRectangle, Color.Black,
                               TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.WordBreak)
     End Sub
 End Class
