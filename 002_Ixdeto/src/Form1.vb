@@ -1212,7 +1212,7 @@ EMatch_Err:
                 ' so a value from the old list cannot stay selected.
                 If vl.m_VarType = GrmIType.tSet Then
                     '指向Function的
-                    vl.SetText("")
+                    vl.SetText = ""
                     vl.setList.clear()
 
                     ' 加载新值

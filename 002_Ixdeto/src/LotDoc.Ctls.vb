@@ -32,6 +32,7 @@ Partial Public Class LotDoc
                 ' The nested steps stand one under another, indented, above the add-slot for a new step.
                 Dim box As New HFlowLayoutPanel()
                 box.FlowDirection = FlowDirection.TopDown
+                box.WrapContents = False
                 box.Margin = New Padding(20, 2, 0, 2)
                 If frm.Controls.Count > 0 Then frm.SetFlowBreak(frm.Controls(frm.Controls.Count - 1), True)
                 frm.Controls.Add(box)

@@ -17,7 +17,7 @@ Public Class Workbook
             sheet = New Worksheet(Me, IO.Path.GetFileNameWithoutExtension(csvPath))
             If IO.File.Exists(csvPath) Then sheet.LoadCsv(csvPath)
         End If
-        Worksheets.Add(sheet)
+        Worksheets.Insert(0, sheet)
         ActiveSheet = sheet
     End Sub
 
@@ -34,18 +34,46 @@ Public Class Workbook
 End Class
 
 Public Class Sheets
-    Inherits List(Of Worksheet)
+    Implements IEnumerable(Of Worksheet)
+
+    Private ReadOnly m_list As New List(Of Worksheet)
 
     ''' <summary>A sheet by its 1-based position or by its name.</summary>
-    Default Public Overloads ReadOnly Property Item(ByVal Index As Object) As Worksheet
+    Default Public ReadOnly Property Item(ByVal Index As Object) As Worksheet
         Get
             If TypeOf Index Is String Then Return Find(Index)
-            Return MyBase.Item(CInt(Index) - 1)
+            Return m_list(CInt(Index) - 1)
         End Get
     End Property
 
-    Public Overloads Function Find(ByVal name As String) As Worksheet
-        Return Me.FirstOrDefault(Function(s) String.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase))
+    Public ReadOnly Property Count As Integer
+        Get
+            Return m_list.Count
+        End Get
+    End Property
+
+    Friend Function Find(ByVal name As String) As Worksheet
+        Return m_list.FirstOrDefault(Function(s) String.Equals(s.Name, name, StringComparison.OrdinalIgnoreCase))
+    End Function
+
+    Friend Function IndexOf(ByVal sheet As Worksheet) As Integer
+        Return m_list.IndexOf(sheet)
+    End Function
+
+    Friend Sub Insert(ByVal index As Integer, ByVal sheet As Worksheet)
+        m_list.Insert(index, sheet)
+    End Sub
+
+    Friend Sub Remove(ByVal sheet As Worksheet)
+        m_list.Remove(sheet)
+    End Sub
+
+    Public Function GetEnumerator() As IEnumerator(Of Worksheet) Implements IEnumerable(Of Worksheet).GetEnumerator
+        Return m_list.GetEnumerator()
+    End Function
+
+    Private Function GetEnumeratorUntyped() As Collections.IEnumerator Implements Collections.IEnumerable.GetEnumerator
+        Return m_list.GetEnumerator()
     End Function
 End Class
 
