@@ -241,6 +241,6 @@ Public Class WizardTests
         Pick(d(1), "F1:H1") : Pick(d(2), "E3:E4") : Pick(d(3), "F2:G3")
         Answer(Nothing, "OK")
         m_form.btns1_next.PerformClick()
-        Assert.StartsWith("待查区域：条件和数据的列数不一样。", Seen.Last())
+        Assert.StartsWith("待填写区：条件和数据的列数不一样。", Seen.Last())
     End Sub
 End Class
