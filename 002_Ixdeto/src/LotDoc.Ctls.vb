@@ -33,7 +33,8 @@ Partial Public Class LotDoc
                 Dim box As New HFlowLayoutPanel()
                 box.FlowDirection = FlowDirection.TopDown
                 box.WrapContents = False
-                box.Margin = New Padding(20, 2, 0, 2)
+                box.Margin = New Padding(0, 2, 0, 2)
+                box.Padding = New Padding(20, 0, 0, 0)
                 If frm.Controls.Count > 0 Then frm.SetFlowBreak(frm.Controls(frm.Controls.Count - 1), True)
                 frm.Controls.Add(box)
                 frm.SetFlowBreak(box, True)

@@ -21,12 +21,6 @@ Public Class Workbook
         ActiveSheet = sheet
     End Sub
 
-    Public ReadOnly Property Sheets As Sheets
-        Get
-            Return Worksheets
-        End Get
-    End Property
-
     ''' <summary>Writes the first sheet back to the CSV file, if the book came from one.</summary>
     Friend Sub SaveCsv(ByVal sheet As Worksheet)
         If Not String.IsNullOrEmpty(FilePath) AndAlso Worksheets.IndexOf(sheet) = 0 Then sheet.WriteCsv(FilePath)
@@ -80,7 +74,6 @@ End Class
 Public Enum XlSheetVisibility
     xlSheetVisible = -1
     xlSheetHidden = 0
-    xlSheetVeryHidden = 2
 End Enum
 
 ''' <summary>The workbook's macro project: its modules hold code, which the stand-in never runs.</summary>
