@@ -47,21 +47,11 @@ Public Class Range
         End Get
     End Property
 
-    ''' <summary>
-    ''' The cell at (RowIndex, ColumnIndex) counted from this range's top-left cell. With one index,
-    ''' cells are counted across each row in turn.
-    ''' </summary>
-    Default Public ReadOnly Property Item(ByVal RowIndex As Object, Optional ByVal ColumnIndex As Object = Nothing) As Range
+    ''' <summary>The cell at (RowIndex, ColumnIndex) counted from this range's top-left cell.</summary>
+    Default Public ReadOnly Property Item(ByVal RowIndex As Object, ByVal ColumnIndex As Object) As Range
         Get
-            Dim r As Integer = CInt(RowIndex), c As Integer
-            If ColumnIndex Is Nothing Then
-                Dim cols As Integer = LastColumn - Column + 1
-                c = (r - 1) Mod cols + 1
-                r = (r - 1) \ cols + 1
-            Else
-                c = CInt(ColumnIndex)
-            End If
-            Return New Range(Worksheet, Row + r - 1, Column + c - 1, Row + r - 1, Column + c - 1)
+            Dim r As Integer = Row + CInt(RowIndex) - 1, c As Integer = Column + CInt(ColumnIndex) - 1
+            Return New Range(Worksheet, r, c, r, c)
         End Get
     End Property
 

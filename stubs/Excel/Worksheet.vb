@@ -97,8 +97,9 @@ Public Class Worksheet
     Friend Sub WriteCsv(ByVal path As String)
         Dim rows As Integer = 0, cols As Integer = 0
         For Each k As Long In Values.Keys
-            rows = Math.Max(rows, CellAt(k).Row)
-            cols = Math.Max(cols, CellAt(k).Column)
+            Dim cell As Range = CellAt(k)
+            rows = Math.Max(rows, cell.Row)
+            cols = Math.Max(cols, cell.Column)
         Next
         Dim sb As New Text.StringBuilder
         For r As Integer = 1 To rows
