@@ -133,6 +133,7 @@ Public Class AutoFilTable
 
         m_step = 0
         ChangeStep(m_step)
+        m_Af.CheckSettingOK()
     End Sub
 
     Private Sub FlatArea1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlatArea1.Click
@@ -150,6 +151,7 @@ Public Class AutoFilTable
 
         m_step = 1
         ChangeStep(m_step)
+        m_Af.CheckRelateOK()
     End Sub
 
     Private Sub FlatArea2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlatArea2.Click

@@ -467,9 +467,9 @@ Public Class AutoFillAlg
 
                 t_rStr = Me.GenRangeLisString_PartC(DstSM.C_rngs, DstSM.C_rngsType, rb, ra)
                 If t_rStr = "" Then
-                    rStr = cas & dicSep & rbs
+                    rStr = rbs & dicSep & cas
                 Else
-                    rStr = cas & dicSep & rbs & dicSep & t_rStr
+                    rStr = rbs & dicSep & cas & dicSep & t_rStr
                 End If
 
 

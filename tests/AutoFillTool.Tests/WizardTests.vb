@@ -163,9 +163,12 @@ Public Class WizardTests
         Assert.Equal(2, Labels(m_form.FrmMain.Panel1).Count)
         Click(m_form.FlatArea2)
         Assert.Equal(Drawing.Color.White, m_form.FlatArea2.BackColor)
+        Click(m_form.FlatArea1)
+        Assert.True(m_form.btns2_next.Enabled)
         Answer(Nothing, "Yes")
         Click(m_form.FlatArea0)
         Assert.Empty(Labels(m_form.FrmMain.Panel1))
+        Assert.True(m_form.btns1_next.Enabled)
         Assert.True(m_form.Panel_srcStyle.Visible)
         Answer(Nothing, "OK")
         Click(m_form.FlatArea2)
@@ -186,20 +189,22 @@ Public Class WizardTests
         Assert.Equal("名称,规格,数量,,名称,规格,数量|苹果,大,3,,苹果,大,3;4|苹果,小,5,,梨,中,7|梨,中,7,,桃,小,keep|苹果,大,4,,,,|", Csv(path))
     End Sub
 
-    <Fact>
-    Public Sub FillRowsAndColumnsMatchesBothHeaders()
-        Dim path As String = NewBook(",X,Y,,,Y,X" & vbCrLf & "p,1,2,,q,," & vbCrLf & "q,3,4,,p,,")
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub FillRowsAndColumnsMatchesBothHeadersWhicheverIsLinkedFirst(ByVal columnHeaderFirst As Boolean)
+        Dim path As String = NewBook(",X,Y,,,Y,X" & vbCrLf & "p,1,2,,q,," & vbCrLf & "q,3,4,,p,," & vbCrLf & "p,5,6,,,,")
         m_form.ComboBox1.SelectedIndex = CInt(ATType.RC)
         m_form.ComboBox2.SelectedIndex = CInt(ATType.RC)
         Dim sb = Boxes(m_form.FrmMain.Panel1), db = Boxes(m_form.FrmMain.Panel2)
-        Pick(sb(1), "B1:C1") : Pick(sb(2), "A2:A3") : Pick(sb(3), "B2:C3")
+        Pick(sb(1), "B1:C1") : Pick(sb(2), "A2:A4") : Pick(sb(3), "B2:C4")
         Pick(db(1), "F1:G1") : Pick(db(2), "E2:E3") : Pick(db(3), "F2:G3")
         m_form.btns1_next.PerformClick()
         Dim s = Labels(m_form.FrmMain.Panel1), d = Labels(m_form.FrmMain.Panel2)
-        Drag(s(0), d(0)) : Drag(s(1), d(1))
+        If columnHeaderFirst Then Drag(s(1), d(1)) : Drag(s(0), d(0)) Else Drag(s(0), d(0)) : Drag(s(1), d(1))
         m_form.btns2_next.PerformClick()
         Fill()
-        Assert.Equal(",X,Y,,,Y,X|p,1,2,,q,4,3|q,3,4,,p,2,1|", Csv(path))
+        Assert.Equal(",X,Y,,,Y,X|p,1,2,,q,4,3|q,3,4,,p,""2,6"",""1,5""|p,5,6,,,,|", Csv(path))
     End Sub
 
     <Fact>
