@@ -140,9 +140,9 @@ Public Class MagID
         InitDic()
         Dim str As String = ""
         Dim i As Integer
-        ' The seed is the current second (0–59), so objects seeded in the same second draw the
-        ' same sequence. The dictionary check skips IDs already taken.
-        Dim rm As Random = New Random(DateTime.Now.Second)
+        ' One generator serves every call, so each call goes on with its sequence. The dictionary
+        ' check skips IDs already taken.
+        Static rm As Random = New Random()
         i = 0
         Do While True
             i += 1

@@ -70,7 +70,7 @@ Public Class Form1
         Me.生成VBAToolStripMenuItem.Enabled = False
         Me.关闭ToolStripMenuItem.Enabled = True
 
-        If m_LotDoc.m_LotXmlFunList IsNot Nothing And m_LotDoc.m_LotXmlFunList.Count > 0 Then
+        If m_LotDoc.m_LotXmlFunList IsNot Nothing AndAlso m_LotDoc.m_LotXmlFunList.Count > 0 Then
             Me.btn_Exec.Enabled = True
             Me.btn_Pharse.Enabled = True
             Me.btn_VBA.Enabled = True
@@ -1741,6 +1741,7 @@ IsVar_Err:
                 Case shItemClass.Info
                 Case shItemClass.Var
                     '属性的Var不可能包含更多类型
+                    If itm.varList Is Nothing Then Exit Select
                     For Each shAttr As ShowObjectAttr In itm.varList
                         If shAttr.ObjectOrAttr = "Object" Then
                             DoFocus_Object(shAttr, bFocus)

@@ -789,8 +789,8 @@ ERR_HANDLE:
         Dim s As String
         s = ""
         ' The add box's expected type follows the type of the last entry in the list. It is empty
-        ' when the list is Nothing.
-        If objOrAttr.varList Is Nothing Then
+        ' when the list is Nothing or empty.
+        If objOrAttr.varList Is Nothing OrElse objOrAttr.varList.Count = 0 Then
             s = ""
         Else
             Dim shLastAttr As ShowObjectAttr = objOrAttr.varList.Item(objOrAttr.varList.Count - 1)
@@ -873,10 +873,8 @@ ERR_HANDLE:
         PharseLotXml_Obj(orgNode, nshOBJ)
         nshOBJ.parent = parentItem
         orgNode = Nothing
-        ' Only the first entry of the parent's list is overwritten, whatever position the replaced
-        ' object held. The model therefore stays consistent only when the object being replaced is
-        ' that first entry.
-        objOrAttr.parent.varList.Item(0) = nshOBJ
+        ' The replaced object's own entry in the parent's list is overwritten.
+        objOrAttr.parent.varList.Item(objOrAttr.parent.varList.IndexOf(objOrAttr)) = nshOBJ
 
         Dim nshFI As New ShowFunctionItem
 
@@ -1108,7 +1106,7 @@ ERR_HANDLE:
 
         ' The result list is filled through ReserveSearchTravelID, starting from the item found
         ' for id.
-        ReserveSearchTravelID(RltLst, obj, 0)
+        Return ReserveSearchTravelID(RltLst, obj, 0)
 
     End Function
 

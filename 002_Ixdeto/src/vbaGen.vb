@@ -290,8 +290,8 @@ Public Class VBAGen
             Case "选中区域"
                 cmbObect.vbaText = "Selection"
             Case "文本"
-                ' Wraps the text in double quotes as it stands.
-                cmbObect.vbaText = """" & cmbObect.ObjValue & """"
+                ' Wraps the text in double quotes, doubling the quotes inside it.
+                cmbObect.vbaText = """" & Replace(cmbObect.ObjValue, """", """""") & """"
             Case "数字"
                 ' Numbers and colours go into the macro unquoted, as typed.
                 cmbObect.vbaText = cmbObect.ObjValue
@@ -366,7 +366,7 @@ Public Class VBAGen
                 tmp = cmbAttr.MainBody & ".EntireRow.Cells(1, Columns.Count).End(xlToLeft)"
                 cmbAttr.vbaText = CStr(tmp)
             Case "的第N到第M个字符"
-                tmp = "mid(" & cmbAttr.MainBody & ",[目标1],[目标2])"
+                tmp = "mid(" & cmbAttr.MainBody & ",[目标1],([目标2])-([目标1])+1)"
                 cmbAttr.vbaText = CStr(tmp)
             Case "的前N个字符"
                 tmp = "left(" & cmbAttr.MainBody & ",[目标])"

@@ -130,6 +130,43 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub EditParametersOfAnAttributeAndOfAScriptFromTheProblemListToTheVba()
+        NewBook("")
+        Dim path As String = TempLot()
+        IO.File.WriteAllText(path, "<?xml version=""1.0"" encoding=""utf-8""?><Ixdeto><Version Value=""1.0.1"" /><Function Name=""设置"" ID=""9-1"">" &
+            "<Var Name=""目标1"" AcceptType=""Object"" ID=""9-2""><Object Name=""单元格"" Type=""Range"" ID=""9-3"">Sheet1!B1</Object><Attr Name=""的值"" Type=""Variant"" ID=""9-4"" /></Var>" &
+            "<Var Name=""目标2"" AcceptType=""Object"" ID=""9-5""><Object Name=""单元格"" Type=""Range"" ID=""9-6"">Sheet1!A1</Object><Attr Name=""的值"" Type=""Variant"" ID=""9-7"" />" &
+            "<Attr Name=""的第N到第M个字符"" Type=""String"" ID=""9-8""><Var Name=""目标1"" AcceptType=""Number"" ID=""9-9"" />" &
+            "<Var Name=""目标2"" AcceptType=""Number"" ID=""9-10""><Object Name=""数字"" Type=""Number"" ID=""9-11"">5</Object></Var></Attr></Var></Function>" &
+            "<Function Name=""设置"" ID=""8-1""><Var Name=""目标1"" AcceptType=""Object"" ID=""8-2""><Attr Name=""的值"" Type=""Variant"" ID=""8-3"" /></Var>" &
+            "<Var Name=""目标2"" AcceptType=""Object"" ID=""8-4""><Object Name=""数字"" Type=""Number"" ID=""8-5"">4</Object><Object Name=""数字"" Type=""Number"" ID=""8-6"">9</Object></Var></Function></Ixdeto>")
+        Using ed As New Editor(path)
+            Dim chars As ShowObjectAttr = ed.Form.m_LotDoc.GetItem_ByID("9-8")
+            ed.Form.ListView1.Items(ed.Problems().FindIndex(Function(p) p.Contains("的第N到第M个字符 - 参数未填写完整。"))).Selected = True
+            Assert.Equal(BorderStyle.FixedSingle, CType(chars.ctlFrm, Panel).BorderStyle)
+            ed.ClickText(ed.Slot("Object"))
+            Answer("3", "OK")
+            ed.ClickButton("数字")
+            Dim err As String = ""
+            Assert.Contains("Range(""Sheet1!B1"").Value = mid(Range(""Sheet1!A1"").Value,3,(5)-(3)+1)", VBAGen.CreateVBACode(ed.Form.m_LotDoc.m_LotXmlFunList, err))
+
+            Dim second As ShowFunction = ed.Form.m_LotDoc.m_LotXmlFunList(1)
+            Dim nine = ed.Texts().First(Function(t) t.Text = "9")
+            ed.ClickText(nine)
+            ed.ClickText(nine)
+            Answer("5", "OK")
+            ed.ClickButton("数字")
+            Assert.Equal({"4", "5"}, second.GetVarByName("目标2").varList.Select(Function(o) o.ObjectValue))
+
+            Dim target = second.GetVarByName("目标1")
+            Answer(Nothing, "OK")
+            ed.Form.HMiniBtn_MouseClick(Descendants(CType(target.varList(0).ctlFrm, Control)).OfType(Of HMiniButton).Single(), New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+            Assert.Empty(target.varList)
+            Assert.Equal("", CType(target.ctl, HText).m_AttrMainBodyType)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SaveWritesTheScriptThatReopensWithTheSameBlocks()
         NewBook("")
         Dim path As String = TempLot("sample2.lot")

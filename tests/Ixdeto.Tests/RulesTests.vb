@@ -61,10 +61,18 @@ Public Class RulesTests
     Public Sub LoopObjectsAreOfferedOnlyInsideTheirLoop()
         Dim doc As LotDoc = Load("sample1.lot")
         Dim inside As New List(Of String), target As New List(Of String)
-        doc.SearchTravelID(inside, "1-11")
+        Assert.True(doc.SearchTravelID(inside, "1-11"))
         doc.SearchTravelID(target, "1-3")
         Assert.Equal({"1"}, inside)
         Assert.Empty(target)
+    End Sub
+
+    <Fact>
+    Public Sub NewIdsStayFreshOverManyCallsInAFewSeconds()
+        Dim ids As New MagID
+        Dim got As List(Of String) = Enumerable.Range(1, 1500).Select(Function(i) ids.GenID).ToList()
+        Assert.DoesNotContain("", got)
+        Assert.Equal(got.Count, got.Distinct().Count())
     End Sub
 
     <Fact>
