@@ -276,11 +276,11 @@ Public Class AutoFill
         ' "S" and "D" become the label Tags that DoConnectRelate uses to tell source from target.
         s.GenHLCtls("S")
 
-        For i = 0 To s.rHL.Count
+        For i = 0 To s.rHL.Count - 1
             AddHandler s.rHL(i).DragDrop, AddressOf srHL_DragDrop
             AddHandler s.rHL(i).MouseClick, AddressOf HL_MouseClick
         Next
-        For i = 0 To s.cHL.Count
+        For i = 0 To s.cHL.Count - 1
             AddHandler s.cHL(i).DragDrop, AddressOf scHL_DragDrop
             AddHandler s.cHL(i).MouseClick, AddressOf HL_MouseClick
         Next
@@ -294,12 +294,12 @@ Public Class AutoFill
         d.ClearData_Step1()
         d.GenHLCtls("D")
 
-        For i = 0 To d.rHL.Count
+        For i = 0 To d.rHL.Count - 1
             AddHandler d.rHL(i).DragDrop, AddressOf drHL_DragDrop
             AddHandler d.rHL(i).MouseClick, AddressOf HL_MouseClick
 
         Next
-        For i = 0 To d.cHL.Count
+        For i = 0 To d.cHL.Count - 1
             AddHandler d.cHL(i).DragDrop, AddressOf dcHL_DragDrop
             AddHandler d.cHL(i).MouseClick, AddressOf HL_MouseClick
         Next

@@ -114,7 +114,7 @@ Public Class RelateArea
     Public Function FreeFrmCtls()
         On Error Resume Next
         If (frm Is Nothing = False) Then
-            frm.Controls.Clear()
+            Do While frm.Controls.Count > 0 : frm.Controls(0).Dispose() : Loop
             frm.Dispose()
             frm = Nothing
         End If
@@ -210,10 +210,10 @@ Public Class RelateArea
     Public Function FreeHLCtls()
         On Error Resume Next
         If (row Is Nothing = False) Then
-            row.Controls.Clear()
+            Do While row.Controls.Count > 0 : row.Controls(0).Dispose() : Loop
         End If
         If (col Is Nothing = False) Then
-            col.Controls.Clear()
+            Do While col.Controls.Count > 0 : col.Controls(0).Dispose() : Loop
         End If
     End Function
 
