@@ -273,8 +273,8 @@ Public Class AutoFill
     Private Function GenHLCtls_Src()
         On Error Resume Next
         s.ClearData_Step1()
-        ' "S" and "D" become the label Tags that DoConnectRelate uses to tell source from target.
-        s.GenHLCtls("S")
+        ' STAG and DTAG become the label Tags that DoConnectRelate uses to tell source from target.
+        s.GenHLCtls(CtlNameRle.STAG)
 
         For i = 0 To s.rHL.Count - 1
             AddHandler s.rHL(i).DragDrop, AddressOf srHL_DragDrop
@@ -292,7 +292,7 @@ Public Class AutoFill
     Private Function GenHLCtls_Dst()
         On Error Resume Next
         d.ClearData_Step1()
-        d.GenHLCtls("D")
+        d.GenHLCtls(CtlNameRle.DTAG)
 
         For i = 0 To d.rHL.Count - 1
             AddHandler d.rHL(i).DragDrop, AddressOf drHL_DragDrop
@@ -316,7 +316,7 @@ Public Class AutoFill
     End Function
     ''' <summary>
     ''' Turns a label dropped onto another label into a link. A link must join a source label (Tag
-    ''' "S") with a target label (Tag "D"). The pair always goes to AddRelate as source then target,
+    ''' STAG) with a target label (Tag DTAG). The pair always goes to AddRelate as source then target,
     ''' whichever side the drag started from. Returns False if the drag carries no HLabel or both
     ''' ends are on the same side.
     ''' </summary>
@@ -327,7 +327,7 @@ Public Class AutoFill
         ' Equal Tags mean both labels belong to the source side, or both to the target side.
         If HLold.Tag = HLnew.Tag Then MsgBox("请按 [数据区域]-[待查区域]  一一对应的关系进行字段关联！") : Return False
 
-        If HLold.Tag = "S" Then
+        If HLold.Tag = CtlNameRle.STAG Then
             rtMag.AddRelate(HLold, HLnew)
         Else
             rtMag.AddRelate(HLnew, HLold)

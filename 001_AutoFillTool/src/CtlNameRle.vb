@@ -3,7 +3,7 @@ Imports Microsoft.Office.Interop
 Public Class CtlNameRle
 
     ''' <summary>
-    ''' S tags the rule-selection list and D the operation-target list.
+    ''' STAG tags the source field labels and DTAG the target field labels.
     ''' </summary>
     Public Const STAG As String = "S"
     Public Const DTAG As String = "D"
