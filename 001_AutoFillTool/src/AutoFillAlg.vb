@@ -165,7 +165,7 @@ Public Class AutoFillAlg
     ''' <summary>
     ''' This returns the largest cell count among the ranges, and 0 for an empty list.
     ''' </summary>
-    Public Function GetRangeListMinCellsCount(ByVal lst As List(Of Excel.Range)) As Integer
+    Public Function GetRangeListMaxCellsCount(ByVal lst As List(Of Excel.Range)) As Integer
         On Error Resume Next
         Dim ret As Integer = 0
         Dim rg As Excel.Range
@@ -242,8 +242,8 @@ Public Class AutoFillAlg
         Dim c_count As Integer
 
 
-        r_count = Me.GetRangeListMinCellsCount(SrcSM.A_rngs)
-        c_count = Me.GetRangeListMinCellsCount(SrcSM.B_rngs)
+        r_count = Me.GetRangeListMaxCellsCount(SrcSM.A_rngs)
+        c_count = Me.GetRangeListMaxCellsCount(SrcSM.B_rngs)
 
         For r = 1 To r_count
             rStr = Me.GenRangeLisString_Row(SrcSM.A_rngs, r)
@@ -283,7 +283,7 @@ Public Class AutoFillAlg
         Dim r_count As Integer
 
 
-        r_count = Me.GetRangeListMinCellsCount(SrcSM.A_rngs)
+        r_count = Me.GetRangeListMaxCellsCount(SrcSM.A_rngs)
 
         For r = 1 To r_count
             rStr = Me.GenRangeLisString_Row(SrcSM.A_rngs, r)
@@ -312,7 +312,7 @@ Public Class AutoFillAlg
         Dim v As String = ""
         Dim c_count As Integer
 
-        c_count = Me.GetRangeListMinCellsCount(SrcSM.B_rngs)
+        c_count = Me.GetRangeListMaxCellsCount(SrcSM.B_rngs)
 
         For c = 1 To c_count
             colStr = Me.GenRangeLisString_Col(SrcSM.B_rngs, c)
@@ -403,9 +403,9 @@ Public Class AutoFillAlg
         Dim rStr As String = ""
 
         ' 计算，获取大小
-        ra_count = Me.GetRangeListMinCellsCount(DstSM.A_rngs)
-        rb_count = Me.GetRangeListMinCellsCount(DstSM.B_rngs)
-        rc_count = Me.GetRangeListMinCellsCount(DstSM.C_rngs)
+        ra_count = Me.GetRangeListMaxCellsCount(DstSM.A_rngs)
+        rb_count = Me.GetRangeListMaxCellsCount(DstSM.B_rngs)
+        rc_count = Me.GetRangeListMaxCellsCount(DstSM.C_rngs)
 
         Dim pt As PTItem
 
@@ -453,9 +453,9 @@ Public Class AutoFillAlg
         Dim rStr As String = ""
 
         ' 计算，获取大小
-        ra_count = Me.GetRangeListMinCellsCount(DstSM.A_rngs)
-        rb_count = Me.GetRangeListMinCellsCount(DstSM.B_rngs)
-        rc_count = Me.GetRangeListMinCellsCount(DstSM.C_rngs)
+        ra_count = Me.GetRangeListMaxCellsCount(DstSM.A_rngs)
+        rb_count = Me.GetRangeListMaxCellsCount(DstSM.B_rngs)
+        rc_count = Me.GetRangeListMaxCellsCount(DstSM.C_rngs)
 
         Dim pt As PTItem
 
@@ -495,7 +495,7 @@ Public Class AutoFillAlg
         Dim rstr As String = ""
 
 
-        ra_count = Me.GetRangeListMinCellsCount(DstSM.A_rngs)
+        ra_count = Me.GetRangeListMaxCellsCount(DstSM.A_rngs)
 
         Dim pt As PTItem
 
@@ -521,7 +521,7 @@ Public Class AutoFillAlg
 
         Dim rstr As String = ""
 
-        ra_count = Me.GetRangeListMinCellsCount(DstSM.A_rngs)
+        ra_count = Me.GetRangeListMaxCellsCount(DstSM.A_rngs)
 
         Dim pt As PTItem
 
