@@ -87,7 +87,6 @@ Public Class AutoFillAlg
         SrcSM.A_Type = RngType.R
         SrcSM.B_Type = RngType.C
 
-        Dim bRet As Boolean
         ' Source header ranges of type R go to A and type C go to B. Other types are skipped for
         ' the source.
         For Each ri As RelateItem In rtMag.rtLst
@@ -394,7 +393,6 @@ Public Class AutoFillAlg
 
         Dim ra_count As Integer
         Dim rb_count As Integer
-        Dim rc_count As Integer
         Dim ra As Integer
         Dim rb As Integer
         Dim rAStr As String = ""
@@ -405,7 +403,6 @@ Public Class AutoFillAlg
         ' 计算，获取大小
         ra_count = Me.GetRangeListMaxCellsCount(DstSM.A_rngs)
         rb_count = Me.GetRangeListMaxCellsCount(DstSM.B_rngs)
-        rc_count = Me.GetRangeListMaxCellsCount(DstSM.C_rngs)
 
         Dim pt As PTItem
 
@@ -444,7 +441,6 @@ Public Class AutoFillAlg
 
         Dim ra_count As Integer
         Dim rb_count As Integer
-        Dim rc_count As Integer
         Dim ra As Integer
         Dim rb As Integer
         Dim rbs As String = ""
@@ -455,7 +451,6 @@ Public Class AutoFillAlg
         ' 计算，获取大小
         ra_count = Me.GetRangeListMaxCellsCount(DstSM.A_rngs)
         rb_count = Me.GetRangeListMaxCellsCount(DstSM.B_rngs)
-        rc_count = Me.GetRangeListMaxCellsCount(DstSM.C_rngs)
 
         Dim pt As PTItem
 
