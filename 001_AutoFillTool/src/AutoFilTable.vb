@@ -79,7 +79,7 @@ Public Class AutoFilTable
         If m_step = 0 Then
             Dim warMsg As String = ""
             If Me.m_Af.CheckStep0(warMsg) = False Then
-                MsgBox((warMsg))
+                MsgBox(warMsg)
                 Exit Sub
             End If
 
