@@ -1104,9 +1104,9 @@ ERR_HANDLE:
             Return False
         End If
 
-        ' The result list is filled through ReserveSearchTravelID, starting from the item found
+        ' The result list is filled through ReverseSearchTravelID, starting from the item found
         ' for id.
-        Return ReserveSearchTravelID(RltLst, obj, 0)
+        Return ReverseSearchTravelID(RltLst, obj, 0)
 
     End Function
 
@@ -1118,7 +1118,7 @@ ERR_HANDLE:
     ''' skipped, then B makes it 2 and "1" is added. Only the enclosing loops are listed, never the
     ''' nearest step's own loop.
     ''' </summary>
-    Private Function ReserveSearchTravelID(ByRef lst As List(Of String), ByVal item As Object, ByRef funCount As Integer) As Boolean
+    Private Function ReverseSearchTravelID(ByRef lst As List(Of String), ByVal item As Object, ByRef funCount As Integer) As Boolean
         If item Is Nothing Then Return False
 
         Dim tp As String = item.GetType().FullName
@@ -1140,7 +1140,7 @@ ERR_HANDLE:
         End If
 
         If item.parent Is Nothing = False Then
-            ReserveSearchTravelID(lst, item.parent, funCount)
+            ReverseSearchTravelID(lst, item.parent, funCount)
         End If
         Return True
 
@@ -1202,7 +1202,7 @@ ERR_HANDLE:
 
                 ' The owning step's own loop ID is removed here, after the outer walk added it.
                 ' This keeps the nearest step out of the result, which matches
-                ' ReserveSearchTravelID. It is applied only when the object hangs directly off a
+                ' ReverseSearchTravelID. It is applied only when the object hangs directly off a
                 ' step parameter, not when it is nested inside an Attr.
                 If CType(svOBJ.parent, Object).GetType.FullName = GetType(ShowFunctionItem).FullName Then
                     If CType(svOBJ.parent, Object).parent.m_TravelID <> "" Then
