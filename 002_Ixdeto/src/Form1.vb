@@ -318,7 +318,6 @@ Exec_Err:
 
 
     Public Function ShowLableCtls()
-        Dim arr(7, 2) As Object
         Dim lst(,) As Object = {
             {"框架", Me.fl_frm},
             {"操作", Me.fl_op},
@@ -328,12 +327,10 @@ Exec_Err:
             {"属性", Me.fl_attr},
             {"运算", Me.fl_cal}
             }
-        ' Assigning the array replaces the declared shape. On a 2-D array UBound gives the first
-        ' dimension, so the loop runs over the 7 rows (0 to 6).
-        arr = lst
 
-        For i = 0 To UBound(arr)
-            SetFL(CStr(arr(i, 0)), arr(i, 1))
+        ' On a 2-D array UBound gives the first dimension, so the loop runs over the 7 rows.
+        For i = 0 To UBound(lst)
+            SetFL(CStr(lst(i, 0)), lst(i, 1))
         Next
 
 
@@ -943,7 +940,6 @@ Exec_Err:
         If ht Is Nothing Then Return False
 
         Dim AcceptType As String
-        Dim StrArr(6, 2) As String
         Dim stra_match As String
         Dim LstGrmItem As GrmItem
         Dim kvp As KeyValuePair(Of String, GrmItem)
@@ -969,9 +965,6 @@ Exec_Err:
         arr2(5, 0) = "Express"
         arr2(5, 1) = "Express"
 
-        ' Assigning the array replaces the 7x3 declaration, so UBound below is 5 (six rows).
-        StrArr = arr2
-
         If ht.m_VarGrm Is Nothing Then Return False
         AcceptType = ht.m_VarGrm.m_AcceptType
 
@@ -979,9 +972,9 @@ Exec_Err:
         stra_match = ""
         ' If several rows share a type, the last one wins. An AcceptType not in the table finds no
         ' row, and then every Attr item with a type is hidden.
-        For i = 0 To UBound(StrArr)
-            If StrArr(i, 0) = AcceptType Then
-                stra_match = StrArr(i, 1)
+        For i = 0 To UBound(arr2)
+            If arr2(i, 0) = AcceptType Then
+                stra_match = arr2(i, 1)
             End If
         Next
 
