@@ -259,9 +259,7 @@ Public Class Grammar
         'tNone = 10     '无类型 不分类
 
         Dim t_str As String = ""
-        ' The literal on the next line replaces this array with an 11x2 one. UBound therefore
-        ' gives 10, the last row.
-        Dim t_array(16, 2) As Object
+        Dim t_array(,) As Object
         ' Column 0 holds the text and column 1 the enum value. tNone maps back to "", so
         ' StringToGrmIType("Range") gives tRange and back gives "Range". A new GrmIType member
         ' needs a row here, or it converts to "".
@@ -287,7 +285,7 @@ Public Class Grammar
         'tNone = 10     '无类型 不分类
 
         Dim t_str As String = ""
-        Dim t_array(16, 2) As Object
+        Dim t_array(,) As Object
         ' These are the same pairs as in GrmITypeToString but with user-facing labels. A type
         ' without a row here shows an empty tip.
         t_array = New Object(,) {{"函数", GrmIType.tFunction}, {"选项", GrmIType.tSet}, {"对象", GrmIType.tObject}, {"单元格", GrmIType.tRange}, {"数字", GrmIType.tNumber}, {"文本", GrmIType.tString}, {"数字或文本", GrmIType.tVariant}, {"特殊表达式", GrmIType.tExpress}, {"颜色", GrmIType.tColor}, {"真假", GrmIType.tBool}, {"", GrmIType.tNone}}
