@@ -10,8 +10,8 @@ Public Class AutoFilTable
     Private Sub AutoFilTable_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Setting SelectedIndex raises SelectedIndexChanged, whose handlers also build the blocks.
-        Me.ComboBox1.SelectedIndex = 1
-        Me.ComboBox2.SelectedIndex = 1
+        Me.ComboBox1.SelectedIndex = ATType.Col
+        Me.ComboBox2.SelectedIndex = ATType.Col
 
         Me.m_step = 0
         ChangeStep(m_step)
