@@ -420,7 +420,6 @@ Exec_Err:
 
     Public Sub HCombo_SelectedIndexChanged(sender As Object, e As EventArgs)
         Dim s = sender.GetType.FullName
-        Dim outv As Boolean = False
         If s <> GetType(HCombo).FullName Then Exit Sub
 
         ' sender is checked to be an HCombo above. The assignment from Object relies on late
@@ -428,13 +427,7 @@ Exec_Err:
         Dim ht As HCombo = sender
 
         Me.TxtStat.Text = "修改多选项 "
-        outv = m_LotDoc.FunList_ChangeComboValue(ht.m_ID, ht.Text)
-
-        If outv Then
-            Exit Sub
-        End If
-
-        Exit Sub
+        m_LotDoc.FunList_ChangeComboValue(ht.m_ID, ht.Text)
     End Sub
 
     Public Sub HText_TextChanged(sender As Object, e As EventArgs)
@@ -540,7 +533,6 @@ Exec_Err:
         Dim s = sender.GetType.FullName
         If s <> GetType(HText).FullName Then Exit Sub
 
-        Dim ht As HText = sender
         m_SelectControl = Nothing
     End Sub
 
@@ -706,11 +698,10 @@ Exec_Err:
         Dim httn As HMiniButton = sender
         ' The ID is read before deletion, since the control's item is removed afterwards.
         Dim CurSelID As String = httn.m_ID  '此控件的ID，在删除后选中
-        Dim BOK As Boolean = False
         Select Case httn.m_Type
             Case "Function"
                 If MsgBox("是否删除本函数", MsgBoxStyle.OkCancel, "删除确认") = vbCancel Then Exit Sub
-                BOK = m_LotDoc.FunList_DeleteFunction(httn.m_ID)
+                m_LotDoc.FunList_DeleteFunction(httn.m_ID)
             Case "Attr"
                 Dim pid As String = ""
                 ' The owner's variable ID is looked up before the delete, while the item can still
@@ -733,18 +724,13 @@ Exec_Err:
                 End If
 
                 If MsgBox("是否删除本属性", MsgBoxStyle.OkCancel, "删除确认") = vbCancel Then Exit Sub
-                BOK = m_LotDoc.FunList_DeleteAttr(httn.m_ID)
+                m_LotDoc.FunList_DeleteAttr(httn.m_ID)
 
                 ' The owner's limits are reapplied and the script is rechecked after an attribute
                 ' is removed.
                 DoLimits(pid)
                 DoCheckAll()
         End Select
-
-        If BOK Then
-        Else
-
-        End If
 
     End Sub
 
