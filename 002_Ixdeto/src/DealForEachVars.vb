@@ -18,15 +18,13 @@ Public Class DealForEachVars
 
     Public Shared Function GenRangeName(ByVal orderNum As String) As String
 
-        Dim text As String = "当前单元格" & orderNum
-        Return text
+        Return "当前单元格" & orderNum
 
     End Function
 
     Public Shared Function GenCountName(ByVal orderNum As String) As String
 
-        Dim text As String = "当前次数" & orderNum & ""
-        Return text
+        Return "当前次数" & orderNum
 
     End Function
 
