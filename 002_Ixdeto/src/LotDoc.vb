@@ -500,7 +500,7 @@ ERR_HANDLE:
 
         ' The new panel goes into the frame of the parent's parent, which is the item that owns
         ' this entry's parameter.
-        CType(shObj.parent, Object).parent.ctlfrm.controls.add(flow0)
+        shObj.parent.parent.ctlfrm.controls.add(flow0)
 
         If shObj.ObjectOrAttr = "Object" Then
             CreateByObject(flow0, shObj)
@@ -875,8 +875,6 @@ ERR_HANDLE:
         orgNode = Nothing
         ' The replaced object's own entry in the parent's list is overwritten.
         objOrAttr.parent.varList.Item(objOrAttr.parent.varList.IndexOf(objOrAttr)) = nshOBJ
-
-        Dim nshFI As New ShowFunctionItem
 
         CreateByObject(ht.Parent, nshOBJ)
         FunList_RefreshAddAttr(parentVarID)
